@@ -37,7 +37,7 @@ Public Class Inventario
                 If codigo.Text <> "" Then
                     ' Numbers below 1000 are taken as a quantity, not a product code. For example
                     ' "7" then Enter sets qtde to "007".
-                    If CDbl(codigo.Text) < 1000 Then
+                    If IsNumeric(codigo.Text) AndAlso CDbl(codigo.Text) < 1000 Then
                         ' F3 gives a negative quantity, e.g. "12" becomes "-012", so the saved row
                         ' lowers the running total.
                         qtde.Text = "-" + codigo.Text.PadLeft(3, "0")
@@ -51,7 +51,7 @@ Public Class Inventario
 
             Case 13
                 If codigo.Text <> "" Then
-                    If CDbl(codigo.Text) < 1000 Then
+                    If IsNumeric(codigo.Text) AndAlso CDbl(codigo.Text) < 1000 Then
                         qtde.Text = codigo.Text.PadLeft(3, "0")
                         codigo.Text = ""
                     Else
@@ -148,7 +148,7 @@ Public Class Inventario
     ''' Another form may have pointed Scanning at its own handler, so this form's handler is set
     ''' again each time it comes to the front.
     ''' </summary>
-    Private Sub Inventario_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
+    Private Sub Inventario_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
         ' sends the EventHandler to the Scanning class
         Scanning.MyEventHandler = ReaderForm2EventHandler
         Scanning.StartRead()

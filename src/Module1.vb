@@ -39,14 +39,16 @@ Module Module1
     End Sub
 
     Public Sub CriaBD(ByVal nomeBD As String)
-        Dim conexao As New SqlCeEngine("data source=\Storage Card\" & nomeBD & ".sdf")
-        conexao.CreateDatabase()
+        Using conexao As New SqlCeEngine("data source=\Storage Card\" & nomeBD & ".sdf")
+            conexao.CreateDatabase()
+        End Using
     End Sub
 
     Public Sub ExecutaComandoSQL(ByVal sql As String)
         Try
-            Dim com As New SqlCeCommand(sql, conexao)
-            com.ExecuteNonQuery()
+            Using com As New SqlCeCommand(sql, conexao)
+                com.ExecuteNonQuery()
+            End Using
         Catch ex As Exception
             Throw New Exception("Ocorreu um problema na conexão com o base de dados, devido ao seguinte erro: " & ex.Message)
         End Try

@@ -44,6 +44,7 @@ Namespace System.Data.SqlServerCe
     End Class
 
     Public Class SqlCeCommand
+        Implements IDisposable
         Private ReadOnly comando As SqliteCommand
         Private ReadOnly conexao As SqlCeConnection
 
@@ -68,6 +69,11 @@ Namespace System.Data.SqlServerCe
             conexao.Abertos.Add(leitor)
             Return New SqlCeDataReader(leitor)
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            conexao.Abertos.Remove(comando)
+            comando.Dispose()
+        End Sub
     End Class
 
     Public Class SqlCeParameterCollection
@@ -109,6 +115,7 @@ Namespace System.Data.SqlServerCe
     End Class
 
     Public Class SqlCeEngine
+        Implements IDisposable
         Private ReadOnly arquivo As String
 
         Public Sub New(ByVal connectionString As String)
@@ -123,6 +130,10 @@ Namespace System.Data.SqlServerCe
                 Throw New IOException("The database file already exists: " & arquivo)
             End If
             SqliteConnection.CreateFile(arquivo)
+        End Sub
+
+        ''' <summary>Holds nothing open here: CreateFile has already closed the file.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
 

@@ -8,10 +8,11 @@ Public Class ContagemTests
 
     <Fact>
     Public Sub Enter_GravaCodigoConhecidoEMostraTotal()
-        Dim tela = AbreContagem("7891000100103")
+        Dim tela = AbreContagem("7891000100103", "ABC1234")
+        Digita(tela, "ABC1234", Keys.Enter)
         Digita(tela, "7891000100103", Keys.Enter)
         Digita(tela, "7891000100103", Keys.Enter)
-        Assert.Equal({"7891000100103|1", "7891000100103|1"}, Linhas())
+        Assert.Equal({"ABC1234|1", "7891000100103|1", "7891000100103|1"}, Linhas())
         Assert.Equal("2", tela.acumulado.Text)
         Assert.Equal("7891000100103", tela.ultimo.Text)
         Assert.Equal("001", tela.qtde.Text)
@@ -33,6 +34,7 @@ Public Class ContagemTests
     Public Sub F3_TornaAQuantidadeNegativa()
         Dim tela = AbreContagem("7891000100103")
         Digita(tela, "12", Keys.F3)
+        Digita(tela, "ABC", Keys.F3)
         Assert.Equal("-012", tela.qtde.Text)
         Digita(tela, "7891000100103", Keys.Enter)
         Digita(tela, "", Keys.F3)
