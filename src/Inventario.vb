@@ -15,11 +15,10 @@ Public Class Inventario
     Private MyTerminalInfo As Symbol.ResourceCoordination.TerminalInfo = Nothing
 
     Private Sub codigo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles codigo.KeyDown
-        ' Key values are F2 (113), F3 (114) and Enter (13); other keys fall through to the text
-        ' box.
+        ' F2, F3 and Enter are handled here; other keys fall through to the text box.
         Select Case e.KeyValue
             'acumulado
-            Case 113
+            Case Keys.F2
                 ' F2 flips the module-level flag as well as the display, so the choice carries
                 ' over to the next time this form is loaded.
                 If acumulado.Visible = True Then
@@ -33,7 +32,7 @@ Public Class Inventario
                     acumulado.Text = ""
                 End If
                 'multipicador
-            Case 114
+            Case Keys.F3
                 If codigo.Text <> "" Then
                     ' Numbers below 1000 are taken as a quantity, not a product code. For example
                     ' "7" then Enter sets qtde to "007".
@@ -49,7 +48,7 @@ Public Class Inventario
                     codigo.Text = ""
                 End If
 
-            Case 13
+            Case Keys.Enter
                 If codigo.Text <> "" Then
                     If IsNumeric(codigo.Text) AndAlso CDbl(codigo.Text) < 1000 Then
                         qtde.Text = codigo.Text.PadLeft(3, "0")

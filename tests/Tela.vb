@@ -53,7 +53,7 @@ Module Tela
     Public Sub Digita(ByVal tela As Inventario, ByVal texto As String, ByVal tecla As Keys)
         tela.codigo.Text = texto
         Chama(tela.codigo, "OnKeyDown", New KeyEventArgs(tecla))
-        If tecla = Keys.Escape Then Chama(tela.codigo, "OnKeyPress", New KeyPressEventArgs(ChrW(27)))
+        If tecla = Keys.Escape Then Chama(tela.codigo, "OnKeyPress", New KeyPressEventArgs(ChrW(Keys.Escape)))
     End Sub
 
     Private Sub Chama(ByVal controle As Control, ByVal metodo As String, ByVal e As EventArgs)
