@@ -54,8 +54,7 @@ Public Class Inventario
                         qtde.Text = codigo.Text.PadLeft(3, "0")
                         codigo.Text = ""
                     Else
-                        Dim conn As New SqlCeConnection
-                        conn = New SqlCeConnection(strConexao)
+                        Dim conn As New SqlCeConnection(strConexao)
                         Dim sql As String = "SELECT * FROM barras where codigo=@codigo"
                         Dim cmd As SqlCeCommand = New SqlCeCommand(sql, conn)
                         cmd.Parameters.Add(New SqlCeParameter("@codigo", codigo.Text))
@@ -78,8 +77,7 @@ Public Class Inventario
                             ' The sum runs after the insert, so it includes this scan. Earlier
                             ' rows 5 and -2 plus a new 1 give 4.
                             If AtivaAcumulado = True Then
-                                Dim conna As New SqlCeConnection
-                                conna = New SqlCeConnection(strConexao)
+                                Dim conna As New SqlCeConnection(strConexao)
                                 Dim cmda As SqlCeCommand
                                 Dim sqlquery As String = "SELECT SUM(qtde) as qtde FROM inventario where codigo=@codigo"
                                 cmda = New SqlCeCommand(sqlquery, conna)
@@ -165,8 +163,7 @@ Public Class Inventario
             codigo.Text = MyReaderData.Text
 
             'conexao
-            Dim conn As New SqlCeConnection
-            conn = New SqlCeConnection(strConexao)
+            Dim conn As New SqlCeConnection(strConexao)
             Dim sql As String = "SELECT * FROM barras where codigo=@codigo"
             Dim cmd As SqlCeCommand = New SqlCeCommand(sql, conn)
             cmd.Parameters.Add(New SqlCeParameter("@codigo", codigo.Text))
@@ -183,8 +180,7 @@ Public Class Inventario
                     End Try
                 End If
                 If AtivaAcumulado = True Then
-                    Dim conna As New SqlCeConnection
-                    conna = New SqlCeConnection(strConexao)
+                    Dim conna As New SqlCeConnection(strConexao)
                     Dim cmda As SqlCeCommand
                     Dim sqlquery As String = "SELECT SUM(qtde) as qtde FROM inventario where codigo=@codigo"
                     cmda = New SqlCeCommand(sqlquery, conna)
