@@ -39,8 +39,8 @@ Module Module1
     End Sub
 
     Public Sub CriaBD(ByVal nomeBD As String)
-        Using conexao As New SqlCeEngine("data source=\Storage Card\" & nomeBD & ".sdf")
-            conexao.CreateDatabase()
+        Using engine As New SqlCeEngine("data source=\Storage Card\" & nomeBD & ".sdf")
+            engine.CreateDatabase()
         End Using
     End Sub
 
