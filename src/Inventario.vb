@@ -10,7 +10,7 @@ Public Class Inventario
 
     Dim strConexao As String = "data source=\Storage Card\inventario.sdf"
     ' declare the local module level variables
-    Private ReaderForm2EventHandler As EventHandler = Nothing
+    Private ReaderEventHandler As EventHandler = Nothing
     Private MyAudioController As Symbol.Audio.Controller = Nothing
     Private MyTerminalInfo As Symbol.ResourceCoordination.TerminalInfo = Nothing
 
@@ -147,7 +147,7 @@ Public Class Inventario
     ''' </summary>
     Private Sub Inventario_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
         ' sends the EventHandler to the Scanning class
-        Scanning.MyEventHandler = ReaderForm2EventHandler
+        Scanning.MyEventHandler = ReaderEventHandler
         Scanning.StartRead()
     End Sub
 
@@ -258,8 +258,8 @@ Public Class Inventario
         MyTerminalInfo = New Symbol.ResourceCoordination.TerminalInfo
 
         ' initializes the EventHandler variable with the AddressOf the ReadNotify procedure
-        ReaderForm2EventHandler = New EventHandler(AddressOf Inventario_ReadNotify)
-        Scanning.MyEventHandler = ReaderForm2EventHandler
+        ReaderEventHandler = New EventHandler(AddressOf Inventario_ReadNotify)
+        Scanning.MyEventHandler = ReaderEventHandler
         AddHandler Me.Activated, AddressOf Inventario_Activated
         Scanning.StartRead()
 
